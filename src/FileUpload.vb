@@ -386,13 +386,13 @@ Public Class FileUpload
                 End If
             Next
             CreateDirectory(My.Settings.UploadDataXMLPath)
+            CreateDirectory(My.Settings.MasterData)
             ' AutoPick is matched case-insensitively against "YES".
             If My.Settings.AutoPick.ToString.ToUpper = "YES" Then
                 CreateDirectory(My.Settings.AutoPickParameter_Bkppath)
                 CreateDirectory(My.Settings.AutoPickTemplate_BKPpath)
                 CreateDirectory(My.Settings.AutoPickParameterpath)
                 CreateDirectory(My.Settings.AutoPickTemplatepath)
-                CreateDirectory(My.Settings.MasterData)
                 CreateDirectory(My.Settings.AutoPick_MasterParameterpath)
                 CreateDirectory(My.Settings.MergeDirectoryPath)
             End If
