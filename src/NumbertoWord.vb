@@ -6,6 +6,8 @@ Public Class NumbertoWord
 
     Private Shared ReadOnly Ones() As String = {"", "One", "Two", "Three", "Four", "Five", "Six", "Seven", "Eight", "Nine", "Ten", "Eleven", "Twelve", "Thirteen", "Fourteen", "Fifteen", "Sixteen", "Seventeen", "Eighteen", "Nineteen"}
     Private Shared ReadOnly Tens() As String = {"", "", "Twenty", "Thirty", "Forty", "Fifty", "Sixty", "Seventy", "Eighty", "Ninety"}
+    Private Shared ReadOnly Units() As Long = {100000, 1000, 100}
+    Private Shared ReadOnly UnitNames() As String = {"Lakh", "Thousand", "Hundred"}
 
     ''' <summary>
     ''' Only the whole rupees are spelt, and any fraction is dropped. pFlag has no effect.
@@ -25,18 +27,12 @@ Public Class NumbertoWord
             words = SpellWhole(amount \ 10000000) & " Crore "
             amount = amount Mod 10000000
         End If
-        If amount >= 100000 Then
-            words &= SpellBelowHundred(amount \ 100000) & " Lakh "
-            amount = amount Mod 100000
-        End If
-        If amount >= 1000 Then
-            words &= SpellBelowHundred(amount \ 1000) & " Thousand "
-            amount = amount Mod 1000
-        End If
-        If amount >= 100 Then
-            words &= Ones(amount \ 100) & " Hundred "
-            amount = amount Mod 100
-        End If
+        For i As Integer = 0 To Units.Length - 1
+            If amount >= Units(i) Then
+                words &= SpellBelowHundred(amount \ Units(i)) & " " & UnitNames(i) & " "
+                amount = amount Mod Units(i)
+            End If
+        Next
         Return (words & SpellBelowHundred(amount)).Trim
     End Function
 
