@@ -76,7 +76,7 @@ Public Class FileUpload
     Private Function GetDirectory(ByVal ldirectorypath As String) As FileInfo()
 
         Dim currDirInfo As New DirectoryInfo(ldirectorypath)
-        Return currDirInfo.GetFiles("*.xml")
+        Return currDirInfo.GetFiles().Where(Function(f) f.Extension.ToLower = ".xml").ToArray
 
     End Function
 
@@ -1629,7 +1629,7 @@ Public Class FileUpload
     End Sub
 
     Private Sub btnClearResp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearResp.Click
-
+        txtLog.Clear()
 
     End Sub
 
