@@ -11,6 +11,8 @@ Imports StandAlone_E_Forms_Creator
 Friend Module FormHarness
 
     Private CurrentRoot As String
+    Private ReadOnly UiWork As New Concurrent.BlockingCollection(Of Action)
+    Private UiThread As Thread
 
     ''' <summary>
     ''' Points every setting at new folders under one root, in capitals, as the master lookup
@@ -41,12 +43,31 @@ Friend Module FormHarness
     End Function
 
     ''' <summary>
-    ''' Runs test on a new UI thread against that thread's default instance of FileUpload, the one
-    ''' the program's log methods write to, shown so that its Load runs. The folders are removed after.
+    ''' Runs test on the UI thread against its default instance of FileUpload, the one the program's
+    ''' log methods write to, shown so that its Load runs. The folders are removed after. One UI thread
+    ''' serves every test, as Mono posts the BackgroundWorker's completion to the first UI thread.
     ''' </summary>
     Friend Sub RunForm(ByVal test As Action(Of FileUpload))
         Dim failure As ExceptionDispatchInfo = Nothing
-        Dim ui As New Thread(
+        Dim done As New ManualResetEventSlim()
+        ' The ticks are read from ../images/checked.png, so run from src/ as the README starts it.
+        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(top, "images"))
+            top = Path.GetDirectoryName(top.TrimEnd("/"c))
+        End While
+        Directory.SetCurrentDirectory(Path.Combine(top, "src"))
+        If UiThread Is Nothing Then
+            UiThread = New Thread(
+                Sub()
+                    For Each work As Action In UiWork.GetConsumingEnumerable()
+                        work()
+                    Next
+                End Sub)
+            UiThread.IsBackground = True
+            UiThread.SetApartmentState(ApartmentState.STA)
+            UiThread.Start()
+        End If
+        UiWork.Add(
             Sub()
                 Dim form As FileUpload = StandAlone_E_Forms_Creator.My.MyProject.Forms.FileUpload
                 Try
@@ -57,11 +78,10 @@ Friend Module FormHarness
                     failure = ExceptionDispatchInfo.Capture(ex)
                 Finally
                     form.Close()
+                    done.Set()
                 End Try
             End Sub)
-        ui.SetApartmentState(ApartmentState.STA)
-        ui.Start()
-        ui.Join()
+        done.Wait()
         Directory.Delete(CurrentRoot, True)
         If failure IsNot Nothing Then failure.Throw()
     End Sub
