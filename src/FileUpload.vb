@@ -954,6 +954,7 @@ Public Class FileUpload
 
 
             RepatType = pRepattype
+            ddlRepATITEMTEXT = pRepattype
             _DSFieldMap = New DataSet
             _DSIpoTemplate = New DataSet
             _DSPrintingData = New DataSet
