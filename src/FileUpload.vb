@@ -394,6 +394,7 @@ Public Class FileUpload
                 CreateDirectory(My.Settings.AutoPickParameterpath)
                 CreateDirectory(My.Settings.AutoPickTemplatepath)
                 CreateDirectory(My.Settings.AutoPick_MasterParameterpath)
+                CreateDirectory(My.Settings.AutoPick_MasterParameter_Bkppath)
                 CreateDirectory(My.Settings.MergeDirectoryPath)
             End If
 
@@ -426,7 +427,9 @@ Public Class FileUpload
                 ' Auto mode runs DoProcess on its own thread, and manual mode waits for the Create
                 ' button.
                 Dim t As New Thread(AddressOf DoProcess)
-                t.Start()
+                ' The thread starts once Load has returned: until then Mono runs Invoke on the
+                ' calling thread, and the first cycle's log lines would reach another instance.
+                BeginInvoke(New MethodInvoker(AddressOf t.Start))
                 t.IsBackground = True
             Else
                 txtSourcePath.Text = ""

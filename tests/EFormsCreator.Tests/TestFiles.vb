@@ -15,6 +15,7 @@ Friend Module TestFiles
     ''' Zips the files under their own names and returns the ZIP's path.
     ''' </summary>
     Friend Function WriteZip(ByVal zipPath As String, ByVal ParamArray files() As String) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(zipPath))
         Using archive As ZipArchive = ZipFile.Open(zipPath, ZipArchiveMode.Create)
             For Each f As String In files
                 archive.CreateEntryFromFile(f, Path.GetFileName(f))
