@@ -750,6 +750,7 @@ Public Class FileUpload
                                 Invoke(New STATUSUPDATE(AddressOf lblErrStatusMessUpdate), "Template Creation:- " & "Process is TERMINATED By User......" & DateTime.Now.ToString)
                                 Ds_AsbaformsCreationData.Tables.Clear()
                                 _DSInstConfig.Tables.Clear()
+                                Processingflag = False
                                 Exit Sub
 
                             End If

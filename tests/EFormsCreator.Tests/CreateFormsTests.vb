@@ -111,6 +111,7 @@ Public Class CreateFormsTests
                 Assert.Contains("Template Creation:- Process is TERMINATED By User......", form.txtLog.Text)
                 Assert.False(File.Exists(root & "FORMS/" & Now.DayOfYear & "/B7/XYZ_A5.pdf"))
                 Assert.True(File.Exists(parameters))
+                Assert.False(form.Processingflag)
             End Sub)
     End Sub
 
