@@ -3,11 +3,12 @@ Imports System.Runtime.ExceptionServices
 Imports System.Threading
 Imports StandAlone_E_Forms_Creator
 
+' The tests share the settings and one UI thread, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program's form as the program does, on folders of the test's own, and waits for it.
 ''' </summary>
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Friend Module FormHarness
 
     Private CurrentRoot As String
