@@ -1548,8 +1548,9 @@ Public Class FileUpload
 
         Try
             ' The log file path appends "BULKPDF_ERRORLOG\" straight onto ERRORLOGPATH, so that
-            ' setting must end with a separator to match the folder created here.
-            CreateDirectory(My.Settings.ERRORLOGPATH & "\BULKPDF_ERRORLOG")
+            ' setting must end with a separator to match the folder created here. A folder that
+            ' can't be made lands in the Catch below, not in CreateDirectory, which logs here.
+            Directory.CreateDirectory(My.Settings.ERRORLOGPATH & "\BULKPDF_ERRORLOG")
             pFName = My.Settings.ERRORLOGPATH & "BULKPDF_ERRORLOG\" & pFName & ".txt"
             ' Append creates the file if needed. ReadWrite sharing lets the log stay open
             ' elsewhere while being written.

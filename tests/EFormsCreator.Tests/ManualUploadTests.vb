@@ -37,6 +37,11 @@ Public Class ManualUploadTests
                 Assert.Contains("Invalid XML is uploaded. Please Upload Correct XML:- " & malformed, form.txtLog.Text)
                 Assert.Empty(form.lbFileList.Items)
                 Assert.Contains("XmlException", File.ReadAllText(root & "BULKPDF_ERRORLOG/" & DateTime.Now.ToString("dd-MMM-yyyy") & ".txt"))
+                ' An error log folder that can't be made is reported in the window.
+                StandAlone_E_Forms_Creator.My.MySettings.Default("ERRORLOGPATH") = WriteFile(root & "LOGFILE", "") & "/"
+                form.txtSourcePath.Text = malformed
+                form.btnUploadXML.PerformClick()
+                Assert.Contains("Error in Writing File", form.txtLog.Text)
             End Sub)
     End Sub
 
