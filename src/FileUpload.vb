@@ -99,10 +99,16 @@ Public Class FileUpload
 
         While (True)
             If Processingflag = False Then
-                LoadTemplate()
-                LoadMasterXml()
-                LoadParameterFile()
-                InitiatePDFWorks_new()
+                ' A watch-folder file that fails ends this cycle, logged, and is tried again next cycle.
+                Try
+                    LoadTemplate()
+                    LoadMasterXml()
+                    LoadParameterFile()
+                    InitiatePDFWorks_new()
+                Catch ex As Exception
+                    WriteInFile(DateTime.Now.ToString("dd-MMM-yyyy"), ex.ToString)
+                    Invoke(New STATUSUPDATE(AddressOf lblErrStatusMessUpdate), "Error Occured. Please check the error file for details. Path: " & My.Settings.ERRORLOGPATH)
+                End Try
 
                 Thread.Sleep(300000)
 

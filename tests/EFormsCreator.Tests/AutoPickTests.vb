@@ -37,4 +37,16 @@ Public Class AutoPickTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AHalfWrittenZipEndsTheCycleLoggedAndStaysInItsWatchFolder()
+        Dim root As String = UseNewFolders("YES")
+        WriteFile(root & "AUTOPICK/TEMPLATES/TEMPLATES.zip", "PK")
+        RunForm(
+            Sub(form)
+                Assert.True(WaitFor(Function() form.txtLog.Text.Contains("Error Occured. Please check the error file")))
+                Assert.Contains("InvalidDataException", File.ReadAllText(root & "BULKPDF_ERRORLOG/" & DateTime.Now.ToString("dd-MMM-yyyy") & ".txt"))
+                Assert.True(File.Exists(root & "AUTOPICK/TEMPLATES/TEMPLATES.zip"))
+            End Sub)
+    End Sub
+
 End Class
