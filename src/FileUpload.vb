@@ -309,6 +309,7 @@ Public Class FileUpload
 
     Private Sub btnUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUploadXML.Click
         Dim _ds As DataSet = New DataSet
+        If txtSourcePath.Text.Trim = "" Then Exit Sub
         ' The path needs a file name of at least three characters for the extension test.
         If (Path.GetFileName(txtSourcePath.Text).Substring(Path.GetFileName(txtSourcePath.Text).Length - 3)).ToLower <> "zip" Then
 
@@ -1660,6 +1661,7 @@ Public Class FileUpload
     Private Sub btnUploadConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUploadConfig.Click
 
         Dim ITempPath As String = My.Settings.IPOTemplatePath
+        If txtTemplatePath.Text.Trim = "" Then Exit Sub
 
 
         ' Only ZIP files are accepted. They are extracted into IPOTemplatePath, which must end
@@ -1690,6 +1692,7 @@ Public Class FileUpload
 
     Private Sub btnUploadmasterxml_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUploadmasterxml.Click
         Dim _ds As DataSet = New DataSet
+        If txtMasterxmlpath.Text.Trim = "" Then Exit Sub
 
         If (Path.GetFileName(txtMasterxmlpath.Text).Substring(Path.GetFileName(txtMasterxmlpath.Text).Length - 3)).ToLower <> "zip" Then 'ends with check is making a problem i used this work around 
 

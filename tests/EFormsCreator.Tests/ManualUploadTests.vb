@@ -10,6 +10,8 @@ Public Class ManualUploadTests
         Dim zip As String = WriteZip(root & "INPUT/BATCHES.zip", WriteFile(root & "INPUT/Z/B2.xml", PrintingData), WriteFile(root & "INPUT/Z/B3.xml", PrintingData))
         RunForm(
             Sub(form)
+                form.txtSourcePath.Text = ""
+                form.btnUploadXML.PerformClick()
                 form.txtSourcePath.Text = xml
                 form.btnUploadXML.PerformClick()
                 form.txtSourcePath.Text = zip
@@ -54,6 +56,8 @@ Public Class ManualUploadTests
             Sub(form)
                 Dim boxes As List(Of String) = ClosingMessageBoxes(form,
                     Sub()
+                        form.txtTemplatePath.Text = ""
+                        form.btnUploadConfig.PerformClick()
                         form.txtTemplatePath.Text = notZip
                         form.btnUploadConfig.PerformClick()
                         form.txtTemplatePath.Text = zip
@@ -75,7 +79,7 @@ Public Class ManualUploadTests
             Sub(form)
                 Dim boxes As List(Of String) = ClosingMessageBoxes(form,
                     Sub()
-                        For Each upload As String In {xml, zip, wrongTable}
+                        For Each upload As String In {"", xml, zip, wrongTable}
                             form.txtMasterxmlpath.Text = upload
                             form.btnUploadmasterxml.PerformClick()
                         Next
