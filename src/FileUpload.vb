@@ -860,6 +860,7 @@ Public Class FileUpload
         Dim cb As iTextSharp.text.pdf.PdfContentByte = Nothing
         Dim page As iTextSharp.text.pdf.PdfImportedPage = Nothing
         Dim rotation As Integer = 0
+        Dim output As FileStream = Nothing
         Try
             totalFiles = pdfFiles.Length
             ' Merging needs at least two files. With zero or one file, nothing is written and
@@ -873,7 +874,8 @@ Public Class FileUpload
                 'step 1: creation of a document-object
                 pdfDocument = New iTextSharp.text.Document(reader.GetPageSizeWithRotation(1), 18, 18, 18, 18)
                 'step 2: we create a writer that listens to the document
-                writer = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDocument, New FileStream(outputPath, FileMode.OpenOrCreate))
+                output = New FileStream(outputPath, FileMode.Create)
+                writer = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDocument, output)
                 'step 3: we open the document
                 With pdfDocument
                     .Open()
@@ -906,6 +908,9 @@ Public Class FileUpload
 
                     currentFile = currentFile + 1
                     If currentFile < totalFiles Then
+                        ' This file's pages are written out before its reader is closed.
+                        writer.FreeReader(reader)
+                        reader.Close()
                         fileName = pdfFiles(currentFile)
                         reader = New iTextSharp.text.pdf.PdfReader(fileName)
                         pageCount = reader.NumberOfPages
@@ -918,6 +923,9 @@ Public Class FileUpload
         Catch ex As Exception
             ' Any error, including an unreadable input file, returns False with no status message.
             Return False
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If output IsNot Nothing Then output.Close()
         End Try
 
         Return merged

@@ -26,6 +26,13 @@ Public Class CreateFormsTests
                 Assert.False(File.Exists(root & "PARAMETER/B7.xml"))
                 Assert.Empty(form.lbFileList.Items)
                 Assert.Contains("TOTAL COUNT=3" & vbTab & "Current Count = 3" & vbTab & "Application NoA2", form.txtLog.Text)
+                ' The batch sent again, smaller: the merged PDF is written anew, with no old tail.
+                form.txtSourcePath.Text = WriteParameters(root & "INPUT/B7.xml", {<OE_APPLICATIONNO>A1</OE_APPLICATIONNO>, <APPLICANTNAME>R</APPLICANTNAME>, <CUTOFF>0</CUTOFF>})
+                form.btnUploadXML.PerformClick()
+                form.btnCreate.PerformClick()
+                Assert.True(WaitFor(Function() Not form.BackgroundWorker1.IsBusy))
+                Dim merged As String = File.ReadAllText(root & "MERGED/MergedForms/" & Now.DayOfYear & "/B7/B7_SB9.pdf", Text.Encoding.GetEncoding(1252))
+                Assert.Equal(merged.IndexOf("%%EOF"), merged.LastIndexOf("%%EOF"))
             End Sub)
     End Sub
 
