@@ -1506,8 +1506,8 @@ Public Class FileUpload
             WriteInFile(DateTime.Now.ToString("dd-MMM-yyyy"), ex.ToString)
             Exit Sub
         Finally
-            If reader IsNot Nothing Then reader.Close()
             If documen IsNot Nothing Then documen.Close()
+            If reader IsNot Nothing Then reader.Close()
             If fs IsNot Nothing Then fs.Close()
             If writer IsNot Nothing Then writer.Close()
 
