@@ -111,9 +111,10 @@ Public Class CreateFormsTests
             (From n In Enumerable.Range(1, 5) Select {<OE_APPLICATIONNO><%= "A" & n %></OE_APPLICATIONNO>, <APPLICANTNAME>RAVI</APPLICANTNAME>}).ToArray())
         RunForm(
             Sub(form)
+                ' Stop is pressed while the first application's line is written, as the run waits
+                ' for the window there; pressed later, the run may already have ended.
+                AddHandler form.txtLog.TextChanged, Sub() If form.txtLog.Text.Contains("Current Count = 1") Then form.btnCancel.PerformClick()
                 form.btnCreate.PerformClick()
-                Assert.True(WaitFor(Function() form.txtLog.Text.Contains("Current Count = 1")))
-                form.btnCancel.PerformClick()
                 Assert.True(WaitFor(Function() Not form.BackgroundWorker1.IsBusy))
                 Assert.Contains("Template Creation:- Process is TERMINATED By User......", form.txtLog.Text)
                 Assert.False(File.Exists(root & "FORMS/" & Now.DayOfYear & "/B7/XYZ_A5.pdf"))
