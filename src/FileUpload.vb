@@ -126,7 +126,7 @@ Public Class FileUpload
         If LMasterDirName.GetFiles().Length = 0 Then
         Else
             ' Only the newest file is taken per cycle, and the others wait for later cycles.
-            Dim latestFile As FileInfo = LMasterDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).Select(Function(f) f).First()
+            Dim latestFile As FileInfo = LMasterDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).First()
             Dim _ds As DataSet = New DataSet
             ' The extension test reads the last three characters of the name and ignores case. A
             ' name shorter than three characters throws.
@@ -198,7 +198,7 @@ Public Class FileUpload
 
         If ParaDirName.GetFiles().Length = 0 Then
         Else
-            Dim latestFile As FileInfo = ParaDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).Select(Function(f) f).First()
+            Dim latestFile As FileInfo = ParaDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).First()
             Dim _ds As DataSet = New DataSet
             If (Path.GetFileName(latestFile.FullName).Substring(Path.GetFileName(latestFile.FullName).Length - 3)).ToLower <> "zip" Then
 
@@ -261,7 +261,7 @@ Public Class FileUpload
 
         If TempDirName.GetFiles().Length = 0 Then
         Else
-            Dim latestFile As FileInfo = TempDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).Select(Function(f) f).First()
+            Dim latestFile As FileInfo = TempDirName.GetFiles().OrderByDescending(Function(f) f.LastWriteTime).First()
             Dim TemplatePath As String = (My.Settings.IPOTemplatePath)
             ' Templates are accepted only as ZIP files. Anything else stays in the watch folder
             ' and is reported every cycle.
@@ -395,7 +395,7 @@ Public Class FileUpload
             CreateDirectory(My.Settings.UploadDataXMLPath)
             CreateDirectory(My.Settings.MasterData)
             ' AutoPick is matched case-insensitively against "YES".
-            If My.Settings.AutoPick.ToString.ToUpper = "YES" Then
+            If My.Settings.AutoPick.ToUpper = "YES" Then
                 CreateDirectory(My.Settings.AutoPickParameter_Bkppath)
                 CreateDirectory(My.Settings.AutoPickTemplate_BKPpath)
                 CreateDirectory(My.Settings.AutoPickParameterpath)
@@ -412,14 +412,14 @@ Public Class FileUpload
             DisplayDirectory()
             lblParaPath.Text = "Parameter File Path : "
             lblTempPath.Text = "Templates File Path : "
-            txtParameter.Text = My.Settings.UploadDataXMLPath.ToString
+            txtParameter.Text = My.Settings.UploadDataXMLPath
 
             TextBox1.Text = My.Settings.IPOTemplatePath
-            txtMasterxmlpath.Text = My.Settings.MasterData.ToString
+            txtMasterxmlpath.Text = My.Settings.MasterData
             txtMasterxmlpath.ForeColor = Color.Blue
             txtParameter.ForeColor = Color.Blue
             TextBox1.ForeColor = Color.Blue
-            If My.Settings.AutoPick.ToString.ToUpper = "YES" Then
+            If My.Settings.AutoPick.ToUpper = "YES" Then
                 btnLoadXML.Visible = False
                 btnLoadTemplate.Visible = False
                 btnUploadXML.Visible = False
@@ -483,7 +483,7 @@ Public Class FileUpload
             StopFlag = False
             Processingflag = True
             For Each _FInfo As FileInfo In CType(Me.Invoke(New Func(Of IList)(Function() lbFileList.Items.Cast(Of Object).ToList)), IList)
-                _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name.ToString)
+                _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name)
 
                 Dim _Tables As DataTableCollection = _DSInstConfig.Tables
 
@@ -580,7 +580,7 @@ Public Class FileUpload
                     Next
 
 
-                    If My.Settings.JoinPdf.ToString.Trim.ToUpper = "YES" Then
+                    If My.Settings.JoinPdf.Trim.ToUpper = "YES" Then
                         Dim sFolder As String = My.Settings.MergeFileDirectoryname
                         JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, sFolder, BATCHID & "_" & SubBrokercode)
                     End If
@@ -639,7 +639,7 @@ Public Class FileUpload
             For Each _FInfo As FileInfo In CType(Me.Invoke(New Func(Of IList)(Function() lbFileList.Items.Cast(Of Object).ToList)), IList)
                 ' Files are read by name from UploadDataXMLPath, so that setting must end with a
                 ' path separator.
-                _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name.ToString)
+                _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name)
 
                 ' A file without PrintingData stops the whole run, not just this file, and it
                 ' stays in the upload folder.
@@ -662,14 +662,14 @@ Public Class FileUpload
                 ' all upper-cased. For example, symbol "xyz" gives ...XYZ_IPO.XML. An empty
                 ' PrintingData table gives symbol "" and looks for "_IPO.XML". A missing master
                 ' stops the whole run, and the parameter file stays queued.
-                If Not System.IO.File.Exists((My.Settings.MasterData & symbol & "_ipo.xml").ToString.ToUpper) Then
+                If Not System.IO.File.Exists((My.Settings.MasterData & symbol & "_ipo.xml").ToUpper) Then
                     Dim msg As String = "Master Data For Symbol:- " & symbol & "  Is not available "
                     Invoke(New STATUSUPDATE(AddressOf lblErrStatusMessUpdate), msg)
                     Processingflag = False
                     Exit Sub
                 End If
 
-                _DSMasterConfig.ReadXml((My.Settings.MasterData & symbol & "_ipo.xml").ToString.ToUpper)
+                _DSMasterConfig.ReadXml((My.Settings.MasterData & symbol & "_ipo.xml").ToUpper)
 
                 Dim _Tables As DataTableCollection = _DSMasterConfig.Tables
 
@@ -779,7 +779,7 @@ Public Class FileUpload
 
                     ' The merged file takes its name from the SubBrokercode of the last row
                     ' processed.
-                    If My.Settings.JoinPdf.ToString.Trim.ToUpper = "YES" Then
+                    If My.Settings.JoinPdf.Trim.ToUpper = "YES" Then
                         Dim sFolder As String = My.Settings.MergeFileDirectoryname
                         JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, sFolder, BATCHID & "_" & SubBrokercode)
                     End If
@@ -965,7 +965,7 @@ Public Class FileUpload
 
             ' Only EMP and SHA map to the "EMP" category, and everything else maps to "OTH". This
             ' value selects both the field mappings and the template.
-            If pCategory.ToString.Trim.ToUpper = "EMP" Or pCategory.ToString.Trim.ToUpper = "SHA" Then
+            If pCategory.Trim.ToUpper = "EMP" Or pCategory.Trim.ToUpper = "SHA" Then
                 Category = "EMP"
             Else
                 Category = "OTH"
@@ -984,7 +984,7 @@ Public Class FileUpload
             Ds_AsbaformsCreationData.Tables("FieldMapping").DefaultView.RowFilter = "AFM_FIELDTYPE = 'ORIGINAL'  and AFM_REPAT = '" & RepatType & "' and AFM_CATTYPE = '" & Category & "'"
             _DSFieldMap.Tables.Add(Ds_AsbaformsCreationData.Tables("FieldMapping").DefaultView.ToTable())
 
-            Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.RowFilter = "ASIT_DOCTYPE ='0' and ASIT_CATEGORY = '" & Category & "' and ASIT_REPATTYPE = '" & RepatType.ToString & "' "
+            Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.RowFilter = "ASIT_DOCTYPE ='0' and ASIT_CATEGORY = '" & Category & "' and ASIT_REPATTYPE = '" & RepatType & "' "
             _DSIpoTemplate.Tables.Add(Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.ToTable())
 
             ' This keeps only the rows of this application number. Several rows mean several bid
@@ -1004,8 +1004,8 @@ Public Class FileUpload
             Directory.CreateDirectory(pfolderpath)
             ' The Form2A copy is made once per batch folder. File.Copy without overwrite would
             ' throw on the second application without this check.
-            If Not System.IO.File.Exists(pfolderpath & "\" & ddlsymbolITEMTEXT.ToString & "_Form2A.pdf") Then
-                System.IO.File.Copy(strForm2a, pfolderpath & "\" & ddlsymbolITEMTEXT.ToString & "_Form2A.pdf")
+            If Not System.IO.File.Exists(pfolderpath & "\" & ddlsymbolITEMTEXT & "_Form2A.pdf") Then
+                System.IO.File.Copy(strForm2a, pfolderpath & "\" & ddlsymbolITEMTEXT & "_Form2A.pdf")
             End If
             ' With no matching mapping or template, no PDF is written and no error is raised. The
             ' caller still reports the application in its progress line.
@@ -1013,7 +1013,7 @@ Public Class FileUpload
                 ' Only the first matching template row is used.
                 templateFile = _DSIpoTemplate.Tables(0).Rows(0).Item("FULLFILEPATH").ToString
 
-                Dim resultfile As String = pfolderpath & "\" & ddlsymbolITEMTEXT.ToString & "_" & pAppno & ".pdf"
+                Dim resultfile As String = pfolderpath & "\" & ddlsymbolITEMTEXT & "_" & pAppno & ".pdf"
                 ' The template is read from IPOTemplatePath plus FULLFILEPATH, not from the
                 ' ASIT_FILEPATH column.
                 reader = New iTextSharp.text.pdf.PdfReader(root & "\" & templateFile)
@@ -1073,14 +1073,14 @@ Public Class FileUpload
                                     value = _DSPrintingData.Tables(0).Rows(k).Item(tempField).ToString.Trim
                                     If value.Length > 0 Then
                                         If _DSPrintingData.Tables(0).Columns(tempField).ToString = "NOOFSHARES_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "PRICEPERSHARE_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "Discount" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "NETPRICE" Then
-                                            For s As Integer = 0 To value.ToCharArray.Length - 1
+                                            For s As Integer = 0 To value.Length - 1
                                                 ' Digits are reversed because the loop below moves x
                                                 ' one box to the left before drawing each character.
                                                 ' For example, value "150", anchor x 300 and box
                                                 ' size 12 give "0" at 288, "5" at 276 and "1" at
                                                 ' 264, so the number reads 150 and ends in the box
                                                 ' nearest the anchor.
-                                                strNew = value.ToCharArray().GetValue(value.ToCharArray.Length - 1 - s).ToString
+                                                strNew = value(value.Length - 1 - s)
                                                 newstr &= strNew
                                                 strNew = ""
                                             Next
@@ -1118,7 +1118,7 @@ Public Class FileUpload
                                             value = ""
                                         End If
 
-                                        For r As Integer = 0 To value.ToCharArray.Length - 1
+                                        For r As Integer = 0 To value.Length - 1
                                             x = x - _DSFieldMap.Tables(0).Rows(j).Item("AFM_BOXSIZE").ToString
                                             cb.SetColorFill(iTextSharp.text.BaseColor.BLUE)
 
@@ -1127,7 +1127,7 @@ Public Class FileUpload
                                             cb.BeginText()
                                             ' ShowTextAligned treats an alignment of 3 as neither
                                             ' centre nor right, so the character starts at x.
-                                            cb.ShowTextAligned(3, value.ToCharArray.GetValue(r).ToString, x, y, 0)
+                                            cb.ShowTextAligned(3, value(r), x, y, 0)
                                             cb.EndText()
                                         Next
 
@@ -1141,8 +1141,8 @@ Public Class FileUpload
                                 value = IIf(_DSPrintingData.Tables(0).Rows(0).Item(tempField).ToString.Trim = "0", "", _DSPrintingData.Tables(0).Rows(0).Item(tempField).ToString.Trim)
                                 If value.Length > 0 Then
                                     If _DSPrintingData.Tables(0).Columns(tempField).ToString = "NOOFSHARES_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "PRICEPERSHARE_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "Discount" Then
-                                        For s As Integer = 0 To value.ToCharArray.Length - 1
-                                            strNew = value.ToCharArray().GetValue(value.ToCharArray.Length - 1 - s).ToString
+                                        For s As Integer = 0 To value.Length - 1
+                                            strNew = value(value.Length - 1 - s)
                                             newstr &= strNew
                                             strNew = ""
                                         Next
@@ -1150,7 +1150,7 @@ Public Class FileUpload
                                         newstr = ""
                                     End If
 
-                                    For k As Integer = 0 To value.ToCharArray.Length - 1
+                                    For k As Integer = 0 To value.Length - 1
                                         ' Once k reaches AFM_TRUNCATELENGHT, drawing jumps to the
                                         ' continuation point (xo, yo) and carries on from there.
                                         ' With X 100, box 10, XPOSMOVE 80 and truncate 10,
@@ -1207,7 +1207,7 @@ Public Class FileUpload
                                         fontsize = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FONTSIZE").ToString
                                         cb.SetFontAndSize(Helvetica, fontsize)
                                         cb.BeginText()
-                                        cb.ShowTextAligned(3, value.ToCharArray.GetValue(k).ToString, x, y, 0)
+                                        cb.ShowTextAligned(3, value(k), x, y, 0)
                                         cb.EndText()
                                     Next
                                 End If
@@ -1232,7 +1232,7 @@ Public Class FileUpload
                                     yo = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FIELD_YAXIS").ToString - System.Convert.ToInt16(_DSFieldMap.Tables(0).Rows(j).Item("AFM_YPOSMOVE").ToString)
 
                                     If value.Length > System.Convert.ToInt16(_DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT")) Then
-                                        newstrArray = New String() {value.Substring(0, _DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT")), value.Substring(_DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT"), CInt(value.Length) - _DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT"))}
+                                        newstrArray = New String() {value.Substring(0, _DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT")), value.Substring(_DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT"), value.Length - _DSFieldMap.Tables(0).Rows(j).Item("AFM_TRUNCATELENGHT"))}
                                     Else
                                         newstrArray = New String() {value}
                                     End If
@@ -1243,7 +1243,7 @@ Public Class FileUpload
                                                 y = yo
                                             End If
                                             cb.BeginText()
-                                            cb.ShowTextAligned(3, newstrArray(k).ToString, x, y, 0)
+                                            cb.ShowTextAligned(3, newstrArray(k), x, y, 0)
                                             cb.EndText()
                                         Next
                                     End If
@@ -1272,7 +1272,7 @@ Public Class FileUpload
                                             fontsize = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FONTSIZE").ToString
                                             cb.SetFontAndSize(Helvetica, fontsize)
                                             cb.BeginText()
-                                            cb.ShowTextAligned(1, value.ToString, x, y, 0)
+                                            cb.ShowTextAligned(1, value, x, y, 0)
                                             cb.EndText()
                                         Next
                                         x = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FIELD_XAXIS").ToString
@@ -1287,7 +1287,7 @@ Public Class FileUpload
                                         y = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FIELD_YAXIS").ToString
 
                                         If _DSPrintingData.Tables(0).Columns(tempField).ToString = "AMOUNTWORDS" Then
-                                            value = NumbertoWord.SpellIndian(value, False).ToString.ToUpper
+                                            value = NumbertoWord.SpellIndian(value, False).ToUpper
                                             ' Text longer than 69 characters is split on spaces.
                                             ' Words go to the first row until it reaches 60
                                             ' characters, so the word that crosses 60 still stays
@@ -1306,7 +1306,7 @@ Public Class FileUpload
                                                     End If
                                                 Next
                                                 cb.BeginText()
-                                                cb.ShowTextAligned(3, firstrow.ToString, x, y + 7, 0)
+                                                cb.ShowTextAligned(3, firstrow, x, y + 7, 0)
                                                 cb.EndText()
                                                 If secondrow.Length > 0 Then
                                                     value = secondrow
@@ -1461,7 +1461,7 @@ Public Class FileUpload
 
 
                                         cb.BeginText()
-                                        cb.ShowTextAligned(3, value.ToString, x, y, 0)
+                                        cb.ShowTextAligned(3, value, x, y, 0)
                                         cb.EndText()
                                     End If
                                 End If
@@ -1532,10 +1532,10 @@ Public Class FileUpload
 
         For i = 0 To dirInfo.Length - 1
             If i = 0 Then
-                pdfFiles = dirInfo(i).ToString
+                pdfFiles = dirInfo(i)
             Else
 
-                pdfFiles = pdfFiles & "," & dirInfo(i).ToString
+                pdfFiles = pdfFiles & "," & dirInfo(i)
 
             End If
         Next
@@ -1551,10 +1551,10 @@ Public Class FileUpload
         ' gives folder B123 and file B123_SB9.pdf.
         batch_day_part2_array = pbatchid.Split("_")
 
-        Directory.CreateDirectory(newdir & "\" & batch_day_part2_array(0).ToString)
-        If MergePdfFiles(pdfArray, newdir & "\" & batch_day_part2_array(0).ToString & "\" & pbatchid & ".pdf") Then
+        Directory.CreateDirectory(newdir & "\" & batch_day_part2_array(0))
+        If MergePdfFiles(pdfArray, newdir & "\" & batch_day_part2_array(0) & "\" & pbatchid & ".pdf") Then
 
-            Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "Sucessfully Appended:-" & pbatchid & vbNewLine & "Merge File :-" & newdir & "\" & batch_day_part2_array(0).ToString & "\" & pbatchid & ".pdf")
+            Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "Sucessfully Appended:-" & pbatchid & vbNewLine & "Merge File :-" & newdir & "\" & batch_day_part2_array(0) & "\" & pbatchid & ".pdf")
         End If
 
     End Sub
