@@ -135,8 +135,6 @@ Public Class FileUpload
                 Try
                     _ds.ReadXml(latestFile.FullName)
 
-                    Dim tables As DataTableCollection = _ds.Tables
-
                     ' A file without FieldMapping stays in the watch folder. While it is the
                     ' newest, it is picked again every cycle with the same error.
                     If Not _ds.Tables.Contains("FieldMapping") Then
@@ -204,8 +202,6 @@ Public Class FileUpload
 
                 Try
                     _ds.ReadXml(latestFile.FullName)
-
-                    Dim tables As DataTableCollection = _ds.Tables
 
                     ' Parameter files must contain a PrintingData table.
                     If Not _ds.Tables.Contains("PrintingData") Then
@@ -319,8 +315,6 @@ Public Class FileUpload
                 _ds.ReadXml(txtSourcePath.Text)
 
 
-                Dim tables As DataTableCollection = _ds.Tables
-
                 If Not _ds.Tables.Contains("PrintingData") Then
 
                     Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "Invalid XML is uploaded. Please Upload Correct XML:- " & txtSourcePath.Text)
@@ -371,7 +365,6 @@ Public Class FileUpload
 
 
     Private Sub FileUpload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim errmsg As String = ""
         Dim drive As String = ""
 
         Try
@@ -404,10 +397,6 @@ Public Class FileUpload
                 CreateDirectory(My.Settings.AutoPick_MasterParameter_Bkppath)
                 CreateDirectory(My.Settings.MergeDirectoryPath)
             End If
-
-            Dim dDirName As New DirectoryInfo(My.Settings.UploadDataXMLPath)
-            Dim files() As IO.FileInfo
-            files = dDirName.GetFiles("*.xml")
 
             DisplayDirectory()
             lblParaPath.Text = "Parameter File Path : "
@@ -467,25 +456,14 @@ Public Class FileUpload
 
         Dim _DSInstConfig As DataSet = New DataSet
         Dim DTInstConfig As DataTable
-        Dim InputTables As List(Of String) = New List(Of String)
         Dim SubBrokercode As String
 
-        InputTables.Add("SuccessFile")
-        InputTables.Add("ErrorFile")
-        InputTables.Add("NoNameColumn")
-        InputTables.Add("T_AppNo")
-        InputTables.Add("OnlineBatchFile")
-        InputTables.Add("FieldMapping")
-        InputTables.Add("IpoTemplate")
-        InputTables.Add("PrintingData")
         Try
 
             StopFlag = False
             Processingflag = True
             For Each _FInfo As FileInfo In CType(Me.Invoke(New Func(Of IList)(Function() lbFileList.Items.Cast(Of Object).ToList)), IList)
                 _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name)
-
-                Dim _Tables As DataTableCollection = _DSInstConfig.Tables
 
                 Dim nField_Type As New DataColumn("ASIT_FILEPATH", GetType(String))
 
@@ -553,7 +531,6 @@ Public Class FileUpload
                         SubBrokercode = _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("SUBBROKERCODE").ToString
 
                         Try
-                            Dim sw As Stopwatch = System.Diagnostics.Stopwatch.StartNew()
                             If Not StopFlag Then
 
                                 CreateIPOPDF_Orginal(_DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("OE_APPLICATIONNO").ToString, My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("CATEGORY").ToString, _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("AMOUNT_UPPER").ToString, _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("OE_Repat").ToString.Trim, strForm2a)
@@ -565,9 +542,6 @@ Public Class FileUpload
 
                             End If
 
-
-                            sw.Stop()
-                            Dim mill As Long = sw.ElapsedMilliseconds()
 
                             Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "BATCH ID=" & BATCHID & vbTab & "TOTAL COUNT=" & ASBACount & vbTab & "Current Count = " & (asbacountindex + 1) & vbTab & "Application No" & _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("OE_APPLICATIONNO").ToString)
 
@@ -581,8 +555,7 @@ Public Class FileUpload
 
 
                     If My.Settings.JoinPdf.Trim.ToUpper = "YES" Then
-                        Dim sFolder As String = My.Settings.MergeFileDirectoryname
-                        JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, sFolder, BATCHID & "_" & SubBrokercode)
+                        JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, My.Settings.MergeFileDirectoryname, BATCHID & "_" & SubBrokercode)
                     End If
 
                     CreateDirectory(My.Settings.UploadDataXMLPath & "\Executed XMLs")
@@ -618,17 +591,8 @@ Public Class FileUpload
     Private Sub InitiatePDFWorks_new()
 
         Dim _DSInstConfig As DataSet = New DataSet
-        Dim InputTables As List(Of String) = New List(Of String)
         Dim SubBrokercode As String
 
-        InputTables.Add("SuccessFile")
-        InputTables.Add("ErrorFile")
-        InputTables.Add("NoNameColumn")
-        InputTables.Add("T_AppNo")
-        InputTables.Add("OnlineBatchFile")
-        InputTables.Add("FieldMapping")
-        InputTables.Add("IpoTemplate")
-        InputTables.Add("PrintingData")
         Try
 
             StopFlag = False
@@ -670,8 +634,6 @@ Public Class FileUpload
                 End If
 
                 _DSMasterConfig.ReadXml((My.Settings.MasterData & symbol & "_ipo.xml").ToUpper)
-
-                Dim _Tables As DataTableCollection = _DSMasterConfig.Tables
 
                 ' ASIT_FILEPATH is replaced with a column that defaults to IPOTemplatePath, so
                 ' every template row points at the local template folder whatever the master file
@@ -744,7 +706,6 @@ Public Class FileUpload
                         Try
                             SubBrokercode = _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("SUBBROKERCODE").ToString
 
-                            Dim sw As Stopwatch = System.Diagnostics.Stopwatch.StartNew()
                             ' StopFlag is checked before each application, so a stop request lets
                             ' the current PDF finish. Stopping leaves the source XML in place.
                             If Not StopFlag Then
@@ -763,9 +724,6 @@ Public Class FileUpload
                             End If
 
 
-                            sw.Stop()
-                            Dim mill As Long = sw.ElapsedMilliseconds()
-
                             Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "BATCH ID=" & BATCHID & vbTab & "TOTAL COUNT=" & ASBACount & vbTab & "Current Count = " & (asbacountindex + 1) & vbTab & "Application No" & _DSInstConfig.Tables("PrintingData").Rows(asbacountindex).Item("OE_APPLICATIONNO").ToString)
 
 
@@ -780,8 +738,7 @@ Public Class FileUpload
                     ' The merged file takes its name from the SubBrokercode of the last row
                     ' processed.
                     If My.Settings.JoinPdf.Trim.ToUpper = "YES" Then
-                        Dim sFolder As String = My.Settings.MergeFileDirectoryname
-                        JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, sFolder, BATCHID & "_" & SubBrokercode)
+                        JoinPdf(My.Settings.DestinationSuccessPath & Now.DayOfYear.ToString & "\" & BATCHID, My.Settings.MergeFileDirectoryname, BATCHID & "_" & SubBrokercode)
                     End If
 
                     CreateDirectory(My.Settings.UploadDataXMLPath & "\Executed XMLs")
@@ -950,17 +907,13 @@ Public Class FileUpload
         Dim templateFile As String
 
         'REPATTYPE, CATEGORY, FIELDTYPE
-        Dim pdffolderpath As String
 
         Dim newstr As String
 
-        Dim RepatType As String = ""
         Dim Category As String = ""
         Try
 
-            Dim _tomcatsitePath As String = My.Settings.IPOTemplatePath
-
-            root = _tomcatsitePath
+            root = My.Settings.IPOTemplatePath
 
 
             ' Only EMP and SHA map to the "EMP" category, and everything else maps to "OTH". This
@@ -972,19 +925,18 @@ Public Class FileUpload
             End If
 
 
-            RepatType = pRepattype
             ddlRepATITEMTEXT = pRepattype
             _DSFieldMap = New DataSet
             _DSIpoTemplate = New DataSet
             _DSPrintingData = New DataSet
             _DSForm2A = New DataSet
-            ' RepatType, Category and pAppno are pasted into filter expressions, so they must not
+            ' pRepattype, Category and pAppno are pasted into filter expressions, so they must not
             ' contain a single quote. The filter limits the mappings to ORIGINAL fields for this
             ' repat type and category.
-            Ds_AsbaformsCreationData.Tables("FieldMapping").DefaultView.RowFilter = "AFM_FIELDTYPE = 'ORIGINAL'  and AFM_REPAT = '" & RepatType & "' and AFM_CATTYPE = '" & Category & "'"
+            Ds_AsbaformsCreationData.Tables("FieldMapping").DefaultView.RowFilter = "AFM_FIELDTYPE = 'ORIGINAL'  and AFM_REPAT = '" & pRepattype & "' and AFM_CATTYPE = '" & Category & "'"
             _DSFieldMap.Tables.Add(Ds_AsbaformsCreationData.Tables("FieldMapping").DefaultView.ToTable())
 
-            Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.RowFilter = "ASIT_DOCTYPE ='0' and ASIT_CATEGORY = '" & Category & "' and ASIT_REPATTYPE = '" & RepatType & "' "
+            Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.RowFilter = "ASIT_DOCTYPE ='0' and ASIT_CATEGORY = '" & Category & "' and ASIT_REPATTYPE = '" & pRepattype & "' "
             _DSIpoTemplate.Tables.Add(Ds_AsbaformsCreationData.Tables("IpoTemplate").DefaultView.ToTable())
 
             ' This keeps only the rows of this application number. Several rows mean several bid
@@ -1000,7 +952,6 @@ Public Class FileUpload
             ' strForm2a arrives as a bare file name and is resolved against the template root
             ' here.
             strForm2a = root & "\" & strForm2a
-            pdffolderpath = pfolderpath
             Directory.CreateDirectory(pfolderpath)
             ' The Form2A copy is made once per batch folder. File.Copy without overwrite would
             ' throw on the second application without this check.
@@ -1043,7 +994,6 @@ Public Class FileUpload
                 Dim value As String = ""
                 Dim fontsize As Integer
                 Dim newstrArray(1) As String
-                Dim strNew As String = ""
 
                 Dim scale As Single = 75
                 Dim tempField As Integer = 0
@@ -1080,9 +1030,7 @@ Public Class FileUpload
                                                 ' size 12 give "0" at 288, "5" at 276 and "1" at
                                                 ' 264, so the number reads 150 and ends in the box
                                                 ' nearest the anchor.
-                                                strNew = value(value.Length - 1 - s)
-                                                newstr &= strNew
-                                                strNew = ""
+                                                newstr &= value(value.Length - 1 - s)
                                             Next
                                             value = newstr
                                             newstr = ""
@@ -1142,9 +1090,7 @@ Public Class FileUpload
                                 If value.Length > 0 Then
                                     If _DSPrintingData.Tables(0).Columns(tempField).ToString = "NOOFSHARES_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "PRICEPERSHARE_UPPER" Or _DSPrintingData.Tables(0).Columns(tempField).ToString = "Discount" Then
                                         For s As Integer = 0 To value.Length - 1
-                                            strNew = value(value.Length - 1 - s)
-                                            newstr &= strNew
-                                            strNew = ""
+                                            newstr &= value(value.Length - 1 - s)
                                         Next
                                         value = newstr
                                         newstr = ""
@@ -1518,8 +1464,6 @@ Public Class FileUpload
 
         Dim dirInfo As String() = Nothing
         Dim pdfArray As String()
-        Dim asbafrmsdirectory As String = pFormspath
-        Dim fileList As New ArrayList()
         Dim i As Integer = 0
         Dim pdfFiles As String = ""
         Dim newdir As String
@@ -1528,7 +1472,7 @@ Public Class FileUpload
 
         ' GetFiles does not promise any order, and every file in the folder is included, the
         ' Form2A copy among them.
-        dirInfo = Directory.GetFiles(asbafrmsdirectory)
+        dirInfo = Directory.GetFiles(pFormspath)
 
         For i = 0 To dirInfo.Length - 1
             If i = 0 Then
@@ -1708,8 +1652,6 @@ Public Class FileUpload
 
                 _ds.ReadXml(txtMasterxmlpath.Text)
 
-
-                Dim tables As DataTableCollection = _ds.Tables
 
                 ' A master file must contain a FieldMapping table.
                 If Not _ds.Tables.Contains("FieldMapping") Then
