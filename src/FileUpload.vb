@@ -1073,9 +1073,9 @@ Public Class FileUpload
                                             fontsize = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FONTSIZE").ToString
                                             cb.SetFontAndSize(Helvetica, fontsize)
                                             cb.BeginText()
-                                            ' ShowTextAligned treats an alignment of 3 as neither
+                                            ' ShowTextAligned treats ALIGN_JUSTIFIED as neither
                                             ' centre nor right, so the character starts at x.
-                                            cb.ShowTextAligned(3, value(r), x, y, 0)
+                                            cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_JUSTIFIED, value(r), x, y, 0)
                                             cb.EndText()
                                         Next
 
@@ -1153,7 +1153,7 @@ Public Class FileUpload
                                         fontsize = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FONTSIZE").ToString
                                         cb.SetFontAndSize(Helvetica, fontsize)
                                         cb.BeginText()
-                                        cb.ShowTextAligned(3, value(k), x, y, 0)
+                                        cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_JUSTIFIED, value(k), x, y, 0)
                                         cb.EndText()
                                     Next
                                 End If
@@ -1189,7 +1189,7 @@ Public Class FileUpload
                                                 y = yo
                                             End If
                                             cb.BeginText()
-                                            cb.ShowTextAligned(3, newstrArray(k), x, y, 0)
+                                            cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_JUSTIFIED, newstrArray(k), x, y, 0)
                                             cb.EndText()
                                         Next
                                     End If
@@ -1204,8 +1204,8 @@ Public Class FileUpload
                                         y = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FIELD_YAXIS").ToString
                                         ' Each printing-data row is drawn side by side, shifted
                                         ' AFM_XPOSMOVE from the previous one. With X 200 and a
-                                        ' move of 60, the rows are at 200, 260 and 320. Alignment
-                                        ' 1 centres each value on its x.
+                                        ' move of 60, the rows are at 200, 260 and 320.
+                                        ' ALIGN_CENTER centres each value on its x.
                                         For k As Integer = 0 To _DSPrintingData.Tables(0).Rows.Count - 1
                                             value = _DSPrintingData.Tables(0).Rows(k).Item(tempField).ToString.Trim
                                             If Not k = 0 Then
@@ -1218,7 +1218,7 @@ Public Class FileUpload
                                             fontsize = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FONTSIZE").ToString
                                             cb.SetFontAndSize(Helvetica, fontsize)
                                             cb.BeginText()
-                                            cb.ShowTextAligned(1, value, x, y, 0)
+                                            cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_CENTER, value, x, y, 0)
                                             cb.EndText()
                                         Next
                                         x = _DSFieldMap.Tables(0).Rows(j).Item("AFM_FIELD_XAXIS").ToString
@@ -1252,7 +1252,7 @@ Public Class FileUpload
                                                     End If
                                                 Next
                                                 cb.BeginText()
-                                                cb.ShowTextAligned(3, firstrow, x, y + 7, 0)
+                                                cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_JUSTIFIED, firstrow, x, y + 7, 0)
                                                 cb.EndText()
                                                 If secondrow.Length > 0 Then
                                                     value = secondrow
@@ -1407,7 +1407,7 @@ Public Class FileUpload
 
 
                                         cb.BeginText()
-                                        cb.ShowTextAligned(3, value, x, y, 0)
+                                        cb.ShowTextAligned(iTextSharp.text.Element.ALIGN_JUSTIFIED, value, x, y, 0)
                                         cb.EndText()
                                     End If
                                 End If
