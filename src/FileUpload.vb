@@ -120,7 +120,7 @@ Public Class FileUpload
         Dim LMasterPath As String = My.Settings.AutoPick_MasterParameterpath
         Dim LMasterDirName As New DirectoryInfo(LMasterPath)
 
-        Dim LParameterCopyPath As String = My.Settings.AutoPick_MasterParameter_Bkppath
+        Dim LMasterCopyPath As String = My.Settings.AutoPick_MasterParameter_Bkppath
 
 
         If LMasterDirName.GetFiles().Length = 0 Then
@@ -172,7 +172,7 @@ Public Class FileUpload
 
                 ' The backup name is the file name followed by
                 ' _day_month_year_hour_minute_millisecond, without seconds or zero padding.
-                File.Copy(LMasterPath & Path.GetFileName(latestFile.FullName), LParameterCopyPath & Path.GetFileName(latestFile.FullName) & "_" & Now.Day.ToString & "_" & Now.Month.ToString & "_" & Now.Year.ToString & "_" & Now.Hour.ToString & "_" & Now.Minute.ToString & "_" & Now.Millisecond.ToString())
+                File.Copy(LMasterPath & Path.GetFileName(latestFile.FullName), LMasterCopyPath & Path.GetFileName(latestFile.FullName) & "_" & Now.Day.ToString & "_" & Now.Month.ToString & "_" & Now.Year.ToString & "_" & Now.Hour.ToString & "_" & Now.Minute.ToString & "_" & Now.Millisecond.ToString())
 
                 File.Delete(LMasterPath & Path.GetFileName(latestFile.FullName))
                 Invoke(New STATUSUPDATE(AddressOf lblStatusMessUpdate), "Xml Parameter Ready For Processing:- " & latestFile.FullName)
@@ -290,7 +290,7 @@ Public Class FileUpload
 #Region "File_Locations"
 #Region "Form_Button_Events"
 
-#Region "BTN_REPORT_GEN_FUNDFLOW_Click"
+#Region "Parameter File Buttons"
     Private Sub btnLoadXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadXML.Click
         Dim _Ofd As New OpenFileDialog
         _Ofd.CheckFileExists = True
@@ -465,14 +465,14 @@ Public Class FileUpload
             For Each _FInfo As FileInfo In CType(Me.Invoke(New Func(Of IList)(Function() lbFileList.Items.Cast(Of Object).ToList)), IList)
                 _DSInstConfig.ReadXml(My.Settings.UploadDataXMLPath & _FInfo.Name)
 
-                Dim nField_Type As New DataColumn("ASIT_FILEPATH", GetType(String))
+                Dim nFilePathColumn As New DataColumn("ASIT_FILEPATH", GetType(String))
 
-                nField_Type.DefaultValue = My.Settings.IPOTemplatePath
+                nFilePathColumn.DefaultValue = My.Settings.IPOTemplatePath
                 ' In this variant the mappings and templates come from the parameter file itself.
                 ' A file without IpoTemplate fails here, before the PrintingData check.
                 _DSInstConfig.Tables("IpoTemplate").Columns.Remove("ASIT_FILEPATH")
 
-                _DSInstConfig.Tables("IpoTemplate").Columns.Add(nField_Type)
+                _DSInstConfig.Tables("IpoTemplate").Columns.Add(nFilePathColumn)
 
 
                 If Not _DSInstConfig.Tables.Contains("PrintingData") Then
@@ -638,12 +638,12 @@ Public Class FileUpload
                 ' ASIT_FILEPATH is replaced with a column that defaults to IPOTemplatePath, so
                 ' every template row points at the local template folder whatever the master file
                 ' says. If the column is absent, Remove throws and the outer Catch ends the run.
-                Dim nField_Type As New DataColumn("ASIT_FILEPATH", GetType(String))
+                Dim nFilePathColumn As New DataColumn("ASIT_FILEPATH", GetType(String))
 
-                nField_Type.DefaultValue = My.Settings.IPOTemplatePath
+                nFilePathColumn.DefaultValue = My.Settings.IPOTemplatePath
                 _DSMasterConfig.Tables("IpoTemplate").Columns.Remove("ASIT_FILEPATH")
 
-                _DSMasterConfig.Tables("IpoTemplate").Columns.Add(nField_Type)
+                _DSMasterConfig.Tables("IpoTemplate").Columns.Add(nFilePathColumn)
 
                 ' These copies are added to the shared dataset by table name. The dataset must be
                 ' emptied before the next file, or Add throws on the duplicate name, which is why
@@ -782,10 +782,9 @@ Public Class FileUpload
     ''' 20-character message, characters 100 to 119 turn red.
     ''' </summary>
     Public Shared Sub lblErrStatusMessUpdate(ByVal lStatusMess As String)
-        Dim txtlogtext = 0
-        txtlogtext = FileUpload.txtLog.Text.Length
+        Dim start As Integer = FileUpload.txtLog.Text.Length
         FileUpload.txtLog.AppendText(lStatusMess & vbNewLine)
-        FileUpload.txtLog.Select(txtlogtext, lStatusMess.Length)
+        FileUpload.txtLog.Select(start, lStatusMess.Length)
         FileUpload.txtLog.SelectionColor = Color.Red
 
     End Sub
@@ -794,10 +793,9 @@ Public Class FileUpload
     ''' Same as the error version, but colours the new text blue.
     ''' </summary>
     Public Shared Sub lblStatusMessUpdate(ByVal lStatusMess As String)
-        Dim txtlogtext = 0
-        txtlogtext = FileUpload.txtLog.Text.Length
+        Dim start As Integer = FileUpload.txtLog.Text.Length
         FileUpload.txtLog.AppendText(lStatusMess & vbNewLine)
-        FileUpload.txtLog.Select(txtlogtext, lStatusMess.Length)
+        FileUpload.txtLog.Select(start, lStatusMess.Length)
         FileUpload.txtLog.SelectionColor = Color.Blue
 
     End Sub
@@ -898,7 +896,7 @@ Public Class FileUpload
         Dim _DSIpoTemplate As DataSet
         Dim _DSFieldMap As DataSet
         Dim _DSForm2A As DataSet
-        Dim documen As iTextSharp.text.Document = Nothing
+        Dim pdfDocument As iTextSharp.text.Document = Nothing
         Dim fs As System.IO.FileStream = Nothing
         Dim reader As iTextSharp.text.pdf.PdfReader = Nothing
         Dim writer As iTextSharp.text.pdf.PdfWriter = Nothing
@@ -970,16 +968,16 @@ Public Class FileUpload
                 reader = New iTextSharp.text.pdf.PdfReader(root & "\" & templateFile)
                 Dim n As Integer = reader.NumberOfPages
                 Dim firstPageSize As iTextSharp.text.Rectangle = reader.GetPageSizeWithRotation(1)
-                documen = New iTextSharp.text.Document(firstPageSize)
+                pdfDocument = New iTextSharp.text.Document(firstPageSize)
                 ' FileMode.Create replaces an earlier PDF for the same symbol and application
                 ' number.
                 fs = New System.IO.FileStream(resultfile, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                writer = iTextSharp.text.pdf.PdfWriter.GetInstance(documen, fs)
+                writer = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDocument, fs)
                 ' This is an exact, case-sensitive match on "YES".
                 If My.Settings.ReducePDFSize = "YES" Then
                     writer.SetFullCompression()
                 End If
-                documen.Open()
+                pdfDocument.Open()
 
                 Dim cb = writer.DirectContent
                 Dim Helvetica As iTextSharp.text.pdf.BaseFont = iTextSharp.text.pdf.BaseFont.CreateFont(iTextSharp.text.pdf.BaseFont.HELVETICA, iTextSharp.text.pdf.BaseFont.CP1252, iTextSharp.text.pdf.BaseFont.NOT_EMBEDDED)
@@ -1424,8 +1422,8 @@ Public Class FileUpload
                     ' Page 1 is already drawn above, so it is skipped here. The NewPage in the
                     ' first pass ends that filled page. Pages 2 onward are imported one per pass
                     ' at A4 size.
-                    documen.SetPageSize(iTextSharp.text.PageSize.A4)
-                    documen.NewPage()
+                    pdfDocument.SetPageSize(iTextSharp.text.PageSize.A4)
+                    pdfDocument.NewPage()
                     Dim page As iTextSharp.text.pdf.PdfImportedPage = writer.GetImportedPage(reader, pageIndex)
 
                     Dim rotation As Integer = reader.GetPageRotation(pageIndex)
@@ -1452,7 +1450,7 @@ Public Class FileUpload
             WriteInFile(DateTime.Now.ToString("dd-MMM-yyyy"), ex.ToString)
             Exit Sub
         Finally
-            If documen IsNot Nothing Then documen.Close()
+            If pdfDocument IsNot Nothing Then pdfDocument.Close()
             If reader IsNot Nothing Then reader.Close()
             If fs IsNot Nothing Then fs.Close()
             If writer IsNot Nothing Then writer.Close()
