@@ -966,7 +966,6 @@ Public Class FileUpload
                 ' The template is read from IPOTemplatePath plus FULLFILEPATH, not from the
                 ' ASIT_FILEPATH column.
                 reader = New iTextSharp.text.pdf.PdfReader(root & "\" & templateFile)
-                Dim n As Integer = reader.NumberOfPages
                 Dim firstPageSize As iTextSharp.text.Rectangle = reader.GetPageSizeWithRotation(1)
                 pdfDocument = New iTextSharp.text.Document(firstPageSize)
                 ' FileMode.Create replaces an earlier PDF for the same symbol and application
